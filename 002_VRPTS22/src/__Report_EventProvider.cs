@@ -1,0 +1,120 @@
+namespace VRPTS22 {
+    using System;
+    using System.Runtime.InteropServices;
+    using System.Collections;
+
+    /// <summary>
+    /// Holds one sink helper per added handler, for both events, over a single connection point
+    /// that is looked up on first add and released when the last helper is removed.
+    /// </summary>
+    internal sealed class __Report_EventProvider : __Report_Event, IDisposable {
+
+        private UCOMIConnectionPointContainer m_ConnectionPointContainer;
+        private ArrayList m_aEventSinkHelpers;
+        private UCOMIConnectionPoint m_ConnectionPoint;
+
+        /// <summary>
+        /// Runs on the first add, and again after the last removal has released the connection
+        /// point and cleared the list.
+        /// </summary>
+        private void Init() {
+            UCOMIConnectionPoint tempConnectionPoint= null;
+            Guid tempGuid = new Guid(new Byte[] {  
+                                                        0x2e,0x8a,0xa3,0x28,0xd5,0x20,0x71,0x45,0x8c,0xe5,0x8e,0x7b,0x1e,0xdd,0x70,0x1c
+                                                    } );
+            m_ConnectionPointContainer.FindConnectionPoint( ref tempGuid,out tempConnectionPoint);
+            m_ConnectionPoint = tempConnectionPoint;
+            m_aEventSinkHelpers = new ArrayList();    
+       }
+
+        public void add_PrintFooter ( __Report_PrintFooterEventHandler handler ) {
+                // Add and remove share the list and the connection point, so both lock the same
+                // object.
+                lock(this) {
+                    if (m_ConnectionPoint == null)
+                       Init();
+
+                    __Report_SinkHelper tempSinkHelper = new __Report_SinkHelper();
+                    int cookie  = 0;
+                    // The returned cookie is the only way to Unadvise this sink later, so it is
+                    // stored on the helper.
+                    m_ConnectionPoint.Advise( tempSinkHelper, out cookie);
+                    tempSinkHelper.m_dwCookie = cookie;
+                    tempSinkHelper.m_PrintFooterDelegate = handler;
+                    m_aEventSinkHelpers.Add(tempSinkHelper);
+                }
+
+        }
+
+
+        public void remove_PrintFooter ( __Report_PrintFooterEventHandler handler ) {
+                lock(this) {
+                    // Read before RemoveAt, but the loop breaks right after a removal, so the
+                    // stale count is never used as an index.
+                    int eventSinkCount = m_aEventSinkHelpers.Count;
+                    for (int i=0; i < eventSinkCount; i++) {
+                        __Report_SinkHelper tempSinkHelper = (__Report_SinkHelper) m_aEventSinkHelpers[i];
+                        // Only the first matching registration is removed; a handler added twice
+                        // needs two removes.
+                        if(tempSinkHelper.m_PrintFooterDelegate !=null && tempSinkHelper.m_PrintFooterDelegate.Equals( handler)) {
+                            m_aEventSinkHelpers.RemoveAt(i);
+                            m_ConnectionPoint.Unadvise(tempSinkHelper.m_dwCookie);
+                            // A count of 1 means the list is now empty, whichever event its
+                            // handlers belonged to.
+                            if(eventSinkCount == 1) {
+                                  Marshal.ReleaseComObject( m_ConnectionPoint);
+                                  m_ConnectionPoint = null;
+                                  m_aEventSinkHelpers = null;
+                            }
+                            break;
+                        }
+                    }
+                }
+        }
+
+        public void add_NewPage ( __Report_NewPageEventHandler handler ) {
+                lock(this) {
+                    if (m_ConnectionPoint == null)
+                       Init();
+
+                    __Report_SinkHelper tempSinkHelper = new __Report_SinkHelper();
+                    int cookie  = 0;
+                    m_ConnectionPoint.Advise( tempSinkHelper, out cookie);
+                    tempSinkHelper.m_dwCookie = cookie;
+                    tempSinkHelper.m_NewPageDelegate = handler;
+                    m_aEventSinkHelpers.Add(tempSinkHelper);
+                }
+
+        }
+
+
+        public void remove_NewPage ( __Report_NewPageEventHandler handler ) {
+                lock(this) {
+                    int eventSinkCount = m_aEventSinkHelpers.Count;
+                    for (int i=0; i < eventSinkCount; i++) {
+                        __Report_SinkHelper tempSinkHelper = (__Report_SinkHelper) m_aEventSinkHelpers[i];
+                        if(tempSinkHelper.m_NewPageDelegate !=null && tempSinkHelper.m_NewPageDelegate.Equals( handler)) {
+                            m_aEventSinkHelpers.RemoveAt(i);
+                            m_ConnectionPoint.Unadvise(tempSinkHelper.m_dwCookie);
+                            if(eventSinkCount == 1) {
+                                  Marshal.ReleaseComObject( m_ConnectionPoint);
+                                  m_ConnectionPoint = null;
+                                  m_aEventSinkHelpers = null;
+                            }
+                            break;
+                        }
+                    }
+                }
+        }
+        public __Report_EventProvider(Object objSource ) {
+            // The cast throws if the source does not expose connection points; none is looked up
+            // until the first add.
+            m_ConnectionPointContainer = (UCOMIConnectionPointContainer) objSource;
+        }
+
+        public void Dispose() {
+            Finalize();
+            System.GC.SuppressFinalize(this);
+        }
+    }
+}
