@@ -47,6 +47,9 @@ Public Class VRptsDemo
     Private Const EMPLOYEE_LIST_REPORT As Short = 3
     Private Const INVOICE_REPORT As Short = 4
 
+    ' The report goes to a file, the PDF that Page_Load sends.
+    Private Const osFile As VRPTS22.OutputOptions = cOutputToPDF
+
     Private m_db As New OleDbConnection
     Private m_sPDFFile As String
 
@@ -56,6 +59,10 @@ Public Class VRptsDemo
 
         If Request.QueryString.Count = 0 Then
             Response.Write("Report is not specified!")
+            ' Flushed and then suppressed, so the page's markup does not follow the message even
+            ' where Response.End returns.
+            Response.Flush()
+            Response.SuppressContent = True
             Response.End()
             Return
         End If
@@ -104,6 +111,9 @@ Public Class VRptsDemo
             Response.BinaryWrite(byData)
 
             ' Ends the response here so the page's own markup is not appended after the PDF bytes.
+            ' Flushed and then suppressed first, for where Response.End returns.
+            Response.Flush()
+            Response.SuppressContent = True
             Response.End()
         End If
 
@@ -602,7 +612,7 @@ ErrorHandler:
         If IsDBNull(exp) Then
             DBFormat = ""
         Else
-            DBFormat = Format(exp, style)
+            DBFormat = Strings.Format(exp, style)
         End If
     End Function
     ''' <summary>

@@ -283,6 +283,25 @@ namespace VRPTS22
         [DispId(1610809409)]
         [TypeLibFunc(((short)(64)))]
         public virtual extern void StartPrintingWithSetupDialog([In()] int hwnd);
+        
+        public virtual extern int Count { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        
+        /// <summary>
+        /// The index is a VARIANT: a number from 1, or a section's name.
+        /// </summary>
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        [return: MarshalAs(UnmanagedType.Interface)]
+        public virtual extern VRPTS22.Section Section([In()] [MarshalAs(UnmanagedType.Struct)] object Index);
+        
+        public virtual extern bool ShowProcessingDialog { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+        
+        public virtual extern OutputOptions OutputTo { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+        
+        public virtual extern string OutputFilename { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.BStr)] get; [MethodImpl(MethodImplOptions.InternalCall)] [param: MarshalAs(UnmanagedType.BStr)] set; }
+        
+        public virtual extern event __Report_NewPageEventHandler NewPage;
+        
+        public virtual extern event __Report_PrintFooterEventHandler PrintFooter;
     }
     /// <summary>
     /// The COM class for a section. Its DispIds must match the ones on _Section.
@@ -309,6 +328,15 @@ namespace VRPTS22
         [DispId(1610809354)]
         [TypeLibFunc(((short)(64)))]
         public virtual extern void PrintField([In()] [MarshalAs(UnmanagedType.Struct)] object vFieldName);
+        
+        public virtual extern string Name { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.BStr)] get; }
+        
+        /// <summary>
+        /// The index is a VARIANT holding the field's name.
+        /// </summary>
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        [return: MarshalAs(UnmanagedType.Interface)]
+        public virtual extern VRPTS22.Field Field([In()] [MarshalAs(UnmanagedType.Struct)] object Index);
     }
     [System.Runtime.InteropServices.GuidAttribute("FCD1D1C9-FE4F-4BFB-BF48-96377B14AE6B")]
     public enum WindowStates
@@ -432,6 +460,27 @@ namespace VRPTS22
         [DispId(1610809409)]
         [TypeLibFunc(((short)(64)))]
         void StartPrintingWithSetupDialog([In()] int hwnd);
+        
+        int Count { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+        
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        [return: MarshalAs(UnmanagedType.Interface)]
+        VRPTS22.Section Section([In()] [MarshalAs(UnmanagedType.Struct)] object Index);
+        
+        bool ShowProcessingDialog { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+        
+        OutputOptions OutputTo { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+        
+        string OutputFilename { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.BStr)] get; [MethodImpl(MethodImplOptions.InternalCall)] [param: MarshalAs(UnmanagedType.BStr)] set; }
+    }
+    /// <summary>
+    /// The coclass interface that `New Report` creates. Its CoClass names the class that is made.
+    /// </summary>
+    [Guid("AB2CED50-4303-47D9-A3F9-EA5D0E730D28")]
+    [CoClass(typeof(ReportClass))]
+    [ComImport()]
+    public interface Report : _Report, __Report_Event
+    {
     }
     [Guid("50D4A33F-9AEC-431A-9ABC-AF3758DE4B7E")]
     [TypeLibType(((short)(4304)))]
@@ -452,6 +501,31 @@ namespace VRPTS22
         [DispId(1610809354)]
         [TypeLibFunc(((short)(64)))]
         void PrintField([In()] [MarshalAs(UnmanagedType.Struct)] object vFieldName);
+        
+        string Name { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.BStr)] get; }
+        
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        [return: MarshalAs(UnmanagedType.Interface)]
+        VRPTS22.Field Field([In()] [MarshalAs(UnmanagedType.Struct)] object Index);
+    }
+    [Guid("50D4A33F-9AEC-431A-9ABC-AF3758DE4B7E")]
+    [CoClass(typeof(SectionClass))]
+    [ComImport()]
+    public interface Section : _Section
+    {
+    }
+    /// <summary>
+    /// A field of a section. Top and Height are in twips; Value is any value, printed as text, or
+    /// a picture's file path or bytes.
+    /// </summary>
+    public interface Field
+    {
+        
+        object Value { get; set; }
+        
+        int Top { get; set; }
+        
+        int Height { get; set; }
     }
     /// <summary>
     /// The event interface is dispatch-only, so the engine raises events by DispId: 1 for NewPage
@@ -474,13 +548,25 @@ namespace VRPTS22
         void PrintFooter();
     }
     /// <summary>
+    /// The events of the source interface as .NET events. Adding a handler goes through
+    /// __Report_EventProvider, which advises a sink on the engine's connection point.
+    /// </summary>
+    [ComEventInterface(typeof(__Report), typeof(__Report_EventProvider))]
+    [ComVisible(false)]
+    [TypeLibType(((short)(16)))]
+    public interface __Report_Event
+    {
+        
+        event __Report_NewPageEventHandler NewPage;
+        
+        event __Report_PrintFooterEventHandler PrintFooter;
+    }
+    /// <summary>
     /// These delegates are hidden from COM and exist only to hold the sink's handlers.
     /// </summary>
     [ComVisible(false)]
-    [TypeLibType(((short)(16)))]
     public delegate void __Report_NewPageEventHandler();
     
     [ComVisible(false)]
-    [TypeLibType(((short)(16)))]
     public delegate void __Report_PrintFooterEventHandler();
 }

@@ -106,6 +106,10 @@ namespace VRPTS22 {
                     }
                 }
         }
+        event __Report_PrintFooterEventHandler __Report_Event.PrintFooter { add { add_PrintFooter(value); } remove { remove_PrintFooter(value); } }
+
+        event __Report_NewPageEventHandler __Report_Event.NewPage { add { add_NewPage(value); } remove { remove_NewPage(value); } }
+
         public __Report_EventProvider(Object objSource ) {
             // The cast throws if the source does not expose connection points; none is looked up
             // until the first add.
@@ -113,8 +117,30 @@ namespace VRPTS22 {
         }
 
         public void Dispose() {
-            Finalize();
+            Release();
             System.GC.SuppressFinalize(this);
+        }
+
+        ~__Report_EventProvider() {
+            Release();
+        }
+
+        /// <summary>
+        /// Unadvises the sinks still advised and releases the connection point. It never throws,
+        /// because it also runs on the finalizer thread.
+        /// </summary>
+        private void Release() {
+                lock(this) {
+                    try {
+                        if (m_ConnectionPoint != null) {
+                            foreach (__Report_SinkHelper tempSinkHelper in m_aEventSinkHelpers)
+                                m_ConnectionPoint.Unadvise(tempSinkHelper.m_dwCookie);
+                            Marshal.ReleaseComObject(m_ConnectionPoint);
+                        }
+                    }
+                    catch (Exception) {
+                    }
+                }
         }
     }
 }
