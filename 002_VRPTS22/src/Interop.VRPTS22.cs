@@ -477,7 +477,7 @@ namespace VRPTS22
     /// The coclass interface that `New Report` creates. Its CoClass names the class that is made.
     /// </summary>
     [Guid("AB2CED50-4303-47D9-A3F9-EA5D0E730D28")]
-    [CoClass(typeof(ReportClass))]
+    [CoClass(typeof(ReportStandIn))]
     [ComImport()]
     public interface Report : _Report, __Report_Event
     {

@@ -60,10 +60,17 @@ Namespace Global.System.Data.OleDb
     Public Class OleDbDataAdapter
         Public Property SelectCommand As OleDbCommand
 
+        ''' <summary>
+        ''' Each column is named by its field, as Jet names it. SQLite adds ":1" to a name that its
+        ''' nested joins hold twice, such as Address in the invoice's query.
+        ''' </summary>
         Public Function Fill(ByVal dataTable As DataTable) As Integer
             Using cmd As New SqliteCommand(ToSqlite(SelectCommand.CommandText), SelectCommand.Connection.Sqlite)
-                Return New SqliteDataAdapter(cmd).Fill(dataTable)
+                Fill = New SqliteDataAdapter(cmd).Fill(dataTable)
             End Using
+            For Each column As DataColumn In dataTable.Columns
+                column.ColumnName = Regex.Replace(column.ColumnName, ":\d+$", "")
+            Next
         End Function
 
         ''' <summary>
