@@ -560,7 +560,7 @@ ErrorHandler:
                 m_objReport.PrintSection("OrderHeader")
 
                 ' Totals are reset after the new header is printed and before this row's amounts
-                ' are added below.
+                ' are taken below.
                 lSubtotal = 0
                 lFreight = 0
 
@@ -578,7 +578,8 @@ ErrorHandler:
             orderSection.Field("txtDiscount").Value = DBFormat(IIf(dr.IsNull("Discount") = False, dr("Discount"), "0"), "$##,##0.00")
             orderSection.Field("txtExtendedPrice").Value = DBFormat(IIf(dr.IsNull("ExtendedPrice") = False, dr("ExtendedPrice"), "0"), "$##,##0.00")
             lSubtotal = lSubtotal + IIf(dr.IsNull("ExtendedPrice") = False, dr("ExtendedPrice"), "0")
-            lFreight = lFreight + IIf(dr.IsNull("Freight") = False, dr("Freight"), "0")
+            ' Every row of an order repeats its freight, so it is taken once, not added up.
+            lFreight = IIf(dr.IsNull("Freight") = False, dr("Freight"), "0")
 
             'print the section
             m_objReport.PrintSection("OrderDetail")

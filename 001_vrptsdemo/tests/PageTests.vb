@@ -83,6 +83,8 @@ Public Class PageTests
         Assert.DoesNotContain("11070", String.Concat(pages))
         Assert.Contains("11073", pages(0))
         Assert.Matches("Subtotal:\s+\$311\.36", pages(0))
+        Assert.Matches("Freight:\s+\$12\.50", pages(0))
+        Assert.Matches("Total:\s+\$323\.86", pages(0))
         Assert.Contains("11074", pages(1))
         Assert.Matches("Subtotal:\s+\$24\.00", pages(1))
         Assert.Contains("11075", pages(2))
