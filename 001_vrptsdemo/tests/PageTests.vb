@@ -19,11 +19,6 @@ Public Class PageTests
         Return Encoding.UTF8.GetString(m_page.Request(query))
     End Function
 
-    <Fact>
-    Public Sub NoQueryStringSaysReportIsNotSpecified()
-        Assert.Equal("Report is not specified!", Html(""))
-    End Sub
-
     ''' <summary>
     ''' The text of the PDF that the page answers, read by pdftotext; pages end with a form feed.
     ''' </summary>
@@ -40,6 +35,11 @@ Public Class PageTests
         End Using
         IO.File.Delete(file)
     End Function
+
+    <Fact>
+    Public Sub NoQueryStringSaysReportIsNotSpecified()
+        Assert.Equal("Report is not specified!", Html(""))
+    End Sub
 
     <Fact>
     Public Sub ValueThatIsNoNumberShowsErrorInLabel()
