@@ -575,7 +575,7 @@ ErrorHandler:
             orderSection.Field("txtProductName").Value = IIf(dr.IsNull("ProductName") = False, dr("ProductName"), "")
             orderSection.Field("txtQuantity").Value = IIf(dr.IsNull("Quantity") = False, dr("Quantity"), "0")
             orderSection.Field("txtUnitPrice").Value = DBFormat(IIf(dr.IsNull("UnitPrice") = False, dr("UnitPrice"), "0"), "$##,##0.00")
-            orderSection.Field("txtDiscount").Value = DBFormat(IIf(dr.IsNull("Discount") = False, dr("Discount"), "0"), "$##,##0.00")
+            orderSection.Field("txtDiscount").Value = DBFormat(IIf(dr.IsNull("Discount") = False, dr("Discount"), "0"), "0%")
             orderSection.Field("txtExtendedPrice").Value = DBFormat(IIf(dr.IsNull("ExtendedPrice") = False, dr("ExtendedPrice"), "0"), "$##,##0.00")
             lSubtotal = lSubtotal + IIf(dr.IsNull("ExtendedPrice") = False, dr("ExtendedPrice"), "0")
             ' Every row of an order repeats its freight, so it is taken once, not added up.

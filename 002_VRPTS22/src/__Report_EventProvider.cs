@@ -51,7 +51,7 @@ namespace VRPTS22 {
                 lock(this) {
                     // Read before RemoveAt, but the loop breaks right after a removal, so the
                     // stale count is never used as an index.
-                    int eventSinkCount = m_aEventSinkHelpers.Count;
+                    int eventSinkCount = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                     for (int i=0; i < eventSinkCount; i++) {
                         __Report_SinkHelper tempSinkHelper = (__Report_SinkHelper) m_aEventSinkHelpers[i];
                         // Only the first matching registration is removed; a handler added twice
@@ -90,7 +90,7 @@ namespace VRPTS22 {
 
         public void remove_NewPage ( __Report_NewPageEventHandler handler ) {
                 lock(this) {
-                    int eventSinkCount = m_aEventSinkHelpers.Count;
+                    int eventSinkCount = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                     for (int i=0; i < eventSinkCount; i++) {
                         __Report_SinkHelper tempSinkHelper = (__Report_SinkHelper) m_aEventSinkHelpers[i];
                         if(tempSinkHelper.m_NewPageDelegate !=null && tempSinkHelper.m_NewPageDelegate.Equals( handler)) {
