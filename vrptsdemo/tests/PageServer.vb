@@ -39,7 +39,7 @@ Public Class PageServer
     End Sub
 
     ''' <summary>
-    ''' The 001_vrptsdemo folder, which holds the start script and the web root src.
+    ''' The vrptsdemo folder, which holds the start script and the web root src.
     ''' </summary>
     Public Shared Function ProjectFolder() As String
         Return Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
