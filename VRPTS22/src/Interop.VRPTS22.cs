@@ -151,9 +151,9 @@ namespace VRPTS22
     /// because calls are dispatched by these ids.
     /// </summary>
     [ComSourceInterfaces("VRPTS22.__Report\0\0")]
-    [ClassInterface(((short)(0)))]
+    [ClassInterface(ClassInterfaceType.None)]
     [Guid("E3553EA4-BAEC-4909-BF66-1FF2CA9A2C4E")]
-    [TypeLibType(((short)(2)))]
+    [TypeLibType(TypeLibTypeFlags.FCanCreate)]
     [ComImport()]
     public class ReportClass : _Report, Report, __Report_Event
     {
@@ -163,7 +163,7 @@ namespace VRPTS22
         /// </summary>
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(1610809375)]
-        [TypeLibFunc(((short)(64)))]
+        [TypeLibFunc(TypeLibFuncFlags.FHidden)]
         public virtual extern void CalcNumOfLines([In()] [Out()] [MarshalAs(UnmanagedType.Interface)] 
         ref Field fld, [In()] [Out()] ref int NumOfLinesOnPage, [In()] [Out()] ref int TotalNumOfLines);
         
@@ -234,7 +234,7 @@ namespace VRPTS22
         
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(1610809405)]
-        [TypeLibFunc(((short)(64)))]
+        [TypeLibFunc(TypeLibFuncFlags.FHidden)]
         [return: MarshalAs(UnmanagedType.BStr)]
         public virtual extern string GetTmpPath();
         
@@ -243,7 +243,7 @@ namespace VRPTS22
         /// </summary>
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(1610809406)]
-        [TypeLibFunc(((short)(64)))]
+        [TypeLibFunc(TypeLibFuncFlags.FHidden)]
         [return: MarshalAs(UnmanagedType.BStr)]
         public virtual extern string GetTmpName([In()] [Out()] [Optional()] [MarshalAs(UnmanagedType.Struct)] 
         ref object sPath);
@@ -253,7 +253,7 @@ namespace VRPTS22
         /// </summary>
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(1610809407)]
-        [TypeLibFunc(((short)(64)))]
+        [TypeLibFunc(TypeLibFuncFlags.FHidden)]
         [return: MarshalAs(UnmanagedType.Struct)]
         public virtual extern object ByteArray([In()] [MarshalAs(UnmanagedType.BStr)] string FileName);
         
@@ -264,7 +264,7 @@ namespace VRPTS22
         /// </summary>
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(1610809408)]
-        [TypeLibFunc(((short)(64)))]
+        [TypeLibFunc(TypeLibFuncFlags.FHidden)]
         public virtual extern bool ResetPrinter([In()] [Out()] [Optional()] [MarshalAs(UnmanagedType.Struct)] 
         ref object Orientation, [In()] [Out()] [Optional()] [MarshalAs(UnmanagedType.Struct)] 
         ref object PageSize, [In()] [Out()] [Optional()] [MarshalAs(UnmanagedType.Struct)] 
@@ -281,7 +281,7 @@ namespace VRPTS22
         /// </summary>
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(1610809409)]
-        [TypeLibFunc(((short)(64)))]
+        [TypeLibFunc(TypeLibFuncFlags.FHidden)]
         public virtual extern void StartPrintingWithSetupDialog([In()] int hwnd);
         
         public virtual extern int Count { [MethodImpl(MethodImplOptions.InternalCall)] get; }
@@ -306,7 +306,7 @@ namespace VRPTS22
     /// <summary>
     /// The COM class for a section. Its DispIds must match the ones on _Section.
     /// </summary>
-    [ClassInterface(((short)(0)))]
+    [ClassInterface(ClassInterfaceType.None)]
     [Guid("253CBC0E-7B30-47C3-BD24-5F49E368FB8E")]
     [ComImport()]
     public class SectionClass : _Section, Section
@@ -326,7 +326,7 @@ namespace VRPTS22
         /// </summary>
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(1610809354)]
-        [TypeLibFunc(((short)(64)))]
+        [TypeLibFunc(TypeLibFuncFlags.FHidden)]
         public virtual extern void PrintField([In()] [MarshalAs(UnmanagedType.Struct)] object vFieldName);
         
         public virtual extern string Name { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.BStr)] get; }
@@ -369,14 +369,14 @@ namespace VRPTS22
     /// late-bound calls into the engine.
     /// </summary>
     [Guid("AB2CED50-4303-47D9-A3F9-EA5D0E730D28")]
-    [TypeLibType(((short)(4304)))]
+    [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
     [ComImport()]
     public interface _Report
     {
         
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(1610809375)]
-        [TypeLibFunc(((short)(64)))]
+        [TypeLibFunc(TypeLibFuncFlags.FHidden)]
         void CalcNumOfLines([In()] [Out()] [MarshalAs(UnmanagedType.Interface)] ref Field fld, [In()] [Out()] ref int NumOfLinesOnPage, [In()] [Out()] ref int TotalNumOfLines);
         
         [MethodImpl(MethodImplOptions.InternalCall)]
@@ -426,25 +426,25 @@ namespace VRPTS22
         
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(1610809405)]
-        [TypeLibFunc(((short)(64)))]
+        [TypeLibFunc(TypeLibFuncFlags.FHidden)]
         [return: MarshalAs(UnmanagedType.BStr)]
         string GetTmpPath();
         
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(1610809406)]
-        [TypeLibFunc(((short)(64)))]
+        [TypeLibFunc(TypeLibFuncFlags.FHidden)]
         [return: MarshalAs(UnmanagedType.BStr)]
         string GetTmpName([In()] [Out()] [Optional()] [MarshalAs(UnmanagedType.Struct)] ref object sPath);
         
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(1610809407)]
-        [TypeLibFunc(((short)(64)))]
+        [TypeLibFunc(TypeLibFuncFlags.FHidden)]
         [return: MarshalAs(UnmanagedType.Struct)]
         object ByteArray([In()] [MarshalAs(UnmanagedType.BStr)] string FileName);
         
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(1610809408)]
-        [TypeLibFunc(((short)(64)))]
+        [TypeLibFunc(TypeLibFuncFlags.FHidden)]
         bool ResetPrinter([In()] [Out()] [Optional()] [MarshalAs(UnmanagedType.Struct)] 
         ref object Orientation, [In()] [Out()] [Optional()] [MarshalAs(UnmanagedType.Struct)] 
         ref object PageSize, [In()] [Out()] [Optional()] [MarshalAs(UnmanagedType.Struct)] 
@@ -458,7 +458,7 @@ namespace VRPTS22
         
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(1610809409)]
-        [TypeLibFunc(((short)(64)))]
+        [TypeLibFunc(TypeLibFuncFlags.FHidden)]
         void StartPrintingWithSetupDialog([In()] int hwnd);
         
         int Count { [MethodImpl(MethodImplOptions.InternalCall)] get; }
@@ -483,7 +483,7 @@ namespace VRPTS22
     {
     }
     [Guid("50D4A33F-9AEC-431A-9ABC-AF3758DE4B7E")]
-    [TypeLibType(((short)(4304)))]
+    [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
     [ComImport()]
     public interface _Section
     {
@@ -499,7 +499,7 @@ namespace VRPTS22
         
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(1610809354)]
-        [TypeLibFunc(((short)(64)))]
+        [TypeLibFunc(TypeLibFuncFlags.FHidden)]
         void PrintField([In()] [MarshalAs(UnmanagedType.Struct)] object vFieldName);
         
         string Name { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.BStr)] get; }
@@ -533,7 +533,7 @@ namespace VRPTS22
     /// exception.
     /// </summary>
     [InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)]
-    [TypeLibType(((short)(4240)))]
+    [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
     [Guid("28A38A2E-20D5-4571-8CE5-8E7B1EDD701C")]
     [ComImport()]
     public interface __Report
@@ -553,7 +553,7 @@ namespace VRPTS22
     /// </summary>
     [ComEventInterface(typeof(__Report), typeof(__Report_EventProvider))]
     [ComVisible(false)]
-    [TypeLibType(((short)(16)))]
+    [TypeLibType(TypeLibTypeFlags.FHidden)]
     public interface __Report_Event
     {
         
