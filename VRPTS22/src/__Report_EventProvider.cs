@@ -18,12 +18,8 @@ namespace VRPTS22 {
         /// point and cleared the list.
         /// </summary>
         private void Init() {
-            UCOMIConnectionPoint tempConnectionPoint= null;
-            Guid tempGuid = new Guid(new Byte[] {  
-                                                        0x2e,0x8a,0xa3,0x28,0xd5,0x20,0x71,0x45,0x8c,0xe5,0x8e,0x7b,0x1e,0xdd,0x70,0x1c
-                                                    } );
-            m_ConnectionPointContainer.FindConnectionPoint( ref tempGuid,out tempConnectionPoint);
-            m_ConnectionPoint = tempConnectionPoint;
+            Guid tempGuid = typeof(__Report).GUID;
+            m_ConnectionPointContainer.FindConnectionPoint( ref tempGuid,out m_ConnectionPoint);
             m_aEventSinkHelpers = new ArrayList();    
        }
 
@@ -35,11 +31,9 @@ namespace VRPTS22 {
                        Init();
 
                     __Report_SinkHelper tempSinkHelper = new __Report_SinkHelper();
-                    int cookie  = 0;
                     // The returned cookie is the only way to Unadvise this sink later, so it is
                     // stored on the helper.
-                    m_ConnectionPoint.Advise( tempSinkHelper, out cookie);
-                    tempSinkHelper.m_dwCookie = cookie;
+                    m_ConnectionPoint.Advise( tempSinkHelper, out tempSinkHelper.m_dwCookie);
                     tempSinkHelper.m_PrintFooterDelegate = handler;
                     m_aEventSinkHelpers.Add(tempSinkHelper);
                 }
@@ -78,9 +72,7 @@ namespace VRPTS22 {
                        Init();
 
                     __Report_SinkHelper tempSinkHelper = new __Report_SinkHelper();
-                    int cookie  = 0;
-                    m_ConnectionPoint.Advise( tempSinkHelper, out cookie);
-                    tempSinkHelper.m_dwCookie = cookie;
+                    m_ConnectionPoint.Advise( tempSinkHelper, out tempSinkHelper.m_dwCookie);
                     tempSinkHelper.m_NewPageDelegate = handler;
                     m_aEventSinkHelpers.Add(tempSinkHelper);
                 }
