@@ -350,8 +350,8 @@ ErrorHandler:
         Dim empSection As VRPTS22.Section
         Dim iThisNumLines As Short
         Dim aTops(6) As Short
-        Dim a() As Byte
-        Dim i As Integer
+        Dim aPhoto() As Byte
+        Dim iHeaderSize As Integer
         Dim stream As Object
 
         m_objReport.ShowProcessingDialog = False
@@ -439,15 +439,15 @@ ErrorHandler:
             empSection.Field("EmployeeBirthdate").Value = IIf(dr.IsNull("Birthdate"), "", DBFormat(dr.Item("Birthdate"), "MM/dd/yyyy"))
             empSection.Field("EmployeePhone").Value = ChkNull(dr.Item("HomePhone"))
             empSection.Field("EmployeeNotes").Value = ChkNull(dr.Item("Notes"))
-            a = dr.Item("Photo")
+            aPhoto = dr.Item("Photo")
             'Photo columns for Northwind comes in as OLE object - need to
             'strip out the first 78 bytes
-            i = 78
+            iHeaderSize = 78
 
             ' Every row must carry a photo of at least 78 bytes, and only the bytes after that
             ' header are copied.
             stream = New MemoryStream
-            stream.Write(a, i, a.Length - i)
+            stream.Write(aPhoto, iHeaderSize, aPhoto.Length - iHeaderSize)
 
             empSection.Field("EmployeePicture").Value = stream.GetBuffer
 
